@@ -1,0 +1,52 @@
+Partial Class Form2
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblUsername As Label
+    Friend WithEvents btnExit As Button
+    Friend WithEvents lblCredit As Label
+    Friend WithEvents cmbEvents As ComboBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents lblEffects As Label
+    Friend WithEvents btnStart As Button
+    Friend WithEvents lblversion As Label
+    Friend WithEvents Label3 As Label
+    Friend WithEvents set_autoStart As CheckBox
+    Friend WithEvents set_noEffect As CheckBox
+    Friend WithEvents txt_thumbWidth As TextBox
+    Friend WithEvents Label5 As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents txt_thumbHeight As TextBox
+    Friend WithEvents set_hideName As CheckBox
+    Friend WithEvents Label2 As Label
+    Friend WithEvents txtCreditLimit As TextBox
+    Friend WithEvents btnResetUsage As Button
+    Friend WithEvents Label4 As Label
+    Friend WithEvents txt_btnX As TextBox
+    Friend WithEvents Label7 As Label
+    Friend WithEvents txt_btnY As TextBox
+    Friend WithEvents Label8 As Label
+    Friend WithEvents txt_btnWidth As TextBox
+    Friend WithEvents Label9 As Label
+    Friend WithEvents txt_btnHeight As TextBox
+    Friend WithEvents lblStartText As Label
+    Friend WithEvents txtStartText As TextBox
+    Friend WithEvents pnlHeader As Panel
+    Friend WithEvents pnlEventSection As Panel
+    Friend WithEvents pnlSidebar As Panel
+    Friend WithEvents btnNavEvent As Button
+    Friend WithEvents btnNavDesign As Button
+    Friend WithEvents btnNavButtons As Button
+    Friend WithEvents btnNavLimit As Button
+    Friend WithEvents pnlContentContainer As Panel
+    Friend WithEvents pnlPageDesign As Panel
+    Friend WithEvents pnlPageEvent As Panel
+    Friend WithEvents lblTimeoutSetting As Label
+    Friend WithEvents lblLoadingImage As Label
+    Friend WithEvents loadingPreviewBox As PictureBox
+    Friend WithEvents btnSelectLoading As Button
+    Friend WithEvents btnRemoveLoading As Button
+    Friend WithEvents lblNoEffectImage As Label
+    Friend WithEvents noEffectPreviewBox As PictureBox
+    Friend WithEvents btnSelectNoEffect As Button
+    Friend WithEvents btnRemoveNoEffect As Button
+End Class
