@@ -45,6 +45,7 @@ Public Class Constants
     Public Const ENDPOINT_EVENTS As String = "/events"
     Public Const ENDPOINT_IMAGES As String = "/images"
     Public Const ENDPOINT_PROCESS_IMAGE As String = "/process-image"
+    Public Const ENDPOINT_SERVICE_CONFIG As String = "/service-config"
 
     ' Configuration Keys
     Public Const CONFIG_USERNAME As String = "username"

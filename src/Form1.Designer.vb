@@ -216,7 +216,6 @@ Partial Class Form1
         FormBorderStyle = FormBorderStyle.None
         Icon = CType(resources.GetObject("$this.Icon"), Icon)
         MaximizeBox = False
-        MdiChildrenMinimizedAnchorBottom = False
         MinimizeBox = False
         Name = "Form1"
         StartPosition = FormStartPosition.CenterScreen

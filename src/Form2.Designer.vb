@@ -1114,7 +1114,6 @@ Partial Class Form2
         FormBorderStyle = FormBorderStyle.None
         Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         MaximizeBox = False
-        MdiChildrenMinimizedAnchorBottom = False
         MinimizeBox = False
         Name = "Form2"
         StartPosition = FormStartPosition.CenterScreen

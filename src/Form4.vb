@@ -345,7 +345,7 @@ Public Class Form4
                 File.Copy(imagePath, tempFilePath, True)
 
                 Try
-                    Await File.WriteAllBytesAsync(imagePath, processedImageData)
+                    File.WriteAllBytes(imagePath, processedImageData)
 
                     ' Credit tracking: add used credit after successful save if enabled
                     If ConfigurationManager.GetValue(Of Boolean)("enablecreditcheck", False) Then

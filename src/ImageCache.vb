@@ -132,7 +132,7 @@ Public Class ImageCache
 
     Private Shared Function GetCacheFilePath(imageId As Integer, imageUrl As String) As String
         ' Generate a unique filename based on imageId and a stable hash of the imageUrl
-        Dim urlHash As Byte() = SHA256.HashData(Encoding.UTF8.GetBytes(imageUrl))
+        Dim urlHash As Byte() = SHA256.Create().ComputeHash(Encoding.UTF8.GetBytes(imageUrl))
         ' Name is the id plus the first 8 hash bytes as 16 hex digits, e.g. id 42 gives "42-" and
         ' 16 hex characters and ".jpg". The .jpg ending is kept whatever the real format, because
         ' both cleanup methods match only "*.jpg".
