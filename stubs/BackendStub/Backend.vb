@@ -18,7 +18,7 @@ Public Module Backend
 
     ''' <summary>Starts answering on the port and returns the listener (Stop ends it).</summary>
     Public Function Start(port As Integer) As HttpListener
-        Dim data = JObject.Parse(File.ReadAllText(Path.Combine(Path.GetDirectoryName(GetType(Backend).Assembly.Location), "data.json")))
+        Dim data = JObject.Parse(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data.json")))
         Dim listener As New HttpListener()
         listener.Prefixes.Add($"http://127.0.0.1:{port}/")
         listener.Start()
