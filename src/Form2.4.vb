@@ -354,7 +354,7 @@ Partial Public Class Form2
                         Dim eventCounts = eventInfo("count").ToString()
 
                         ' Create a simple object to hold event data
-                        Dim eventItem = New With {.Id = eventId, .Name = eventName, .EventCount = eventCounts}
+                        Dim eventItem = New With {.Id = eventId, .Name = eventName, .EffectCount = eventCounts}
                         cmbEvents.Items.Add(eventItem)
                     End If
                 Next

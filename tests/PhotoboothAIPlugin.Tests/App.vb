@@ -5,9 +5,9 @@ Imports System.Reflection
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Runs the program as Program.Main joins it, on an STA thread of its own under Xvfb: with no
-''' argument Application.Run(Form1), with a photo Application.Run(Form4). Settings and files live
-''' in a temporary home; the back-end stand-in answers on a free loopback port.
+''' Runs the program as Program.Main joins it, under Xvfb: with no argument Application.Run(Form1),
+''' with a photo Application.Run(Form4). Settings and files live in a temporary home; the back-end
+''' stand-in answers on a free loopback port.
 ''' </summary>
 Public NotInheritable Class App
     Implements IDisposable
@@ -15,10 +15,19 @@ Public NotInheritable Class App
     Public Shared ReadOnly Home As String = Path.Combine(Path.GetTempPath(), "pbai-tests-" & Guid.NewGuid().ToString("N"))
     Public Shared ReadOnly BaseUrl As String
 
-    Public Main As Form
-    Private ReadOnly uiThread As Thread
+    ''' <summary>
+    ''' One STA thread runs every program in turn: Mono posts every Await's continuation to the
+    ''' thread that made the first control, so all windows must live on that thread.
+    ''' </summary>
+    Private Shared ReadOnly programs As New Concurrent.BlockingCollection(Of App)()
     ''' <summary>A windowless control of the UI thread, to reach that thread whatever is open.</summary>
-    Private marshal As Control
+    Private Shared marshal As Control
+
+    Public Main As Form
+    Private ReadOnly make As Func(Of Form)
+    Private ReadOnly loaded As New ManualResetEventSlim()
+    Private ReadOnly ended As New ManualResetEventSlim()
+    Private failure As Exception
 
     Shared Sub New()
         Environment.SetEnvironmentVariable("HOME", Home)
@@ -30,6 +39,24 @@ Public NotInheritable Class App
         probe.Stop()
         BackendStub.Backend.Start(port)
         BaseUrl = $"http://127.0.0.1:{port}"
+
+        ' The thread sees only locals: touching App's shared fields would wait on this constructor.
+        Dim ready As New ManualResetEventSlim()
+        Dim queue = programs
+        Dim uiControl As Control = Nothing
+        Dim uiThread As New Thread(Sub()
+                                       uiControl = New Control()
+                                       Dim unused = uiControl.Handle
+                                       ready.Set()
+                                       For Each program In queue.GetConsumingEnumerable()
+                                           program.Run()
+                                       Next
+                                   End Sub)
+        uiThread.SetApartmentState(ApartmentState.STA)
+        uiThread.IsBackground = True
+        uiThread.Start()
+        ready.Wait()
+        marshal = uiControl
     End Sub
 
     Friend Shared ReadOnly Property Settings As Photobooth_AI_Plugin.My.MySettings
@@ -46,26 +73,23 @@ Public NotInheritable Class App
     End Sub
 
     Private Sub New(make As Func(Of Form))
-        Dim loaded As New ManualResetEventSlim()
-        Dim failure As Exception = Nothing
-        uiThread = New Thread(Sub()
-                                  Try
-                                      marshal = New Control()
-                                      marshal.CreateControl()
-                                      Dim unused = marshal.Handle
-                                      Main = make()
-                                      AddHandler Main.Load, Sub() loaded.Set()
-                                      Application.Run(Main)
-                                  Catch ex As Exception
-                                      failure = ex
-                                      loaded.Set()
-                                  End Try
-                              End Sub)
-        uiThread.SetApartmentState(ApartmentState.STA)
-        uiThread.IsBackground = True
-        uiThread.Start()
+        Me.make = make
+        programs.Add(Me)
         Assert.True(loaded.Wait(30000), "the first window did not open")
         If failure IsNot Nothing Then Throw New Exception("the program failed to start", failure)
+    End Sub
+
+    Private Sub Run()
+        Try
+            Main = make()
+            AddHandler Main.Load, Sub() loaded.Set()
+            Application.Run(Main)
+        Catch ex As Exception
+            failure = ex
+        Finally
+            loaded.Set()
+            ended.Set()
+        End Try
     End Sub
 
     ''' <summary>Program.Main with no argument: the login window.</summary>
@@ -78,9 +102,32 @@ Public NotInheritable Class App
         Return New App(Function() New Form4 With {.imagePath = photo})
     End Function
 
-    ''' <summary>Runs the action on the program's UI thread.</summary>
+    ''' <summary>Types the name and password into the login window and presses Login.</summary>
+    Public Sub LogIn(username As String, password As String, Optional remember As Boolean = False)
+        Dim login = CType(Main, Form1)
+        Ui(Sub()
+               login.txtUsername.Text = username
+               login.txtPassword.Text = password
+               login.chkRemember.Checked = remember
+               login.btnLogin.PerformClick()
+           End Sub)
+    End Sub
+
+    ''' <summary>Logs in as the stand-in's user "demo" and returns the dashboard once it is filled.</summary>
+    Public Function OpenDashboard() As Form2
+        LogIn("demo", "demo1234")
+        Dim dashboard = Find(Of Form2)()
+        WaitFor(Function() dashboard.cmbEvents.Items.Count > 0 AndAlso dashboard.lblCredit.Text <> "Credit: 0", "the dashboard's data")
+        Return dashboard
+    End Function
+
+    ''' <summary>
+    ''' Runs the action on the program's UI thread and waits until it is done or has opened a
+    ''' modal window (a MessageBox or a prompt), which the test then answers.
+    ''' </summary>
     Public Sub Ui(action As Action)
-        marshal.Invoke(action)
+        Dim done As IAsyncResult = marshal.BeginInvoke(action)
+        WaitFor(Function() done.IsCompleted OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Modal), "the UI action")
     End Sub
 
     Public Shared Sub WaitFor(condition As Func(Of Boolean), Optional what As String = "condition", Optional seconds As Integer = 30)
@@ -122,22 +169,16 @@ Public NotInheritable Class App
     ''' </summary>
     Public Function HasExited(Optional seconds As Integer = 30) As Boolean
         Dim until As DateTime = DateTime.Now.AddSeconds(seconds)
-        While Not uiThread.Join(100)
+        While Not ended.Wait(100)
             If DateTime.Now > until Then Return False
-            Try
-                marshal.BeginInvoke(New Action(Sub() Return))
-            Catch
-            End Try
+            marshal.BeginInvoke(New Action(Sub() Return))
         End While
         Return True
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If uiThread.IsAlive Then
-            Try
-                marshal.BeginInvoke(New Action(Sub() Application.Exit()))
-            Catch
-            End Try
+        If Not ended.IsSet Then
+            marshal.BeginInvoke(New Action(Sub() Application.Exit()))
             HasExited(10)
         End If
     End Sub
