@@ -35,6 +35,7 @@ Public Class ConfigurationManager
                     Case "enablebackground"
                     Case "enablecreditcheck"
                     Case "creditusage"
+                        My.Settings.creditUsage = CStr(value)
                 End Select
 
                 MarkDirty()
@@ -68,9 +69,9 @@ Public Class ConfigurationManager
                 Case "enablebackground"
                     result = False ' Default to disabled - should be configured in app settings
                 Case "enablecreditcheck"
-                    result = False
+                    result = Val(My.Settings.creditLimit) > 0
                 Case "creditusage"
-                    result = 0
+                    result = CInt(Val(My.Settings.creditUsage))
                 Case Else
                     Return defaultValue
             End Select

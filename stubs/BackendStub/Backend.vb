@@ -127,15 +127,24 @@ Public Module Backend
         Return user
     End Function
 
+    ''' <summary>libgdiplus draws text from one thread at a time.</summary>
+    Private ReadOnly drawing As New Object()
+
     ''' <summary>The effect's name on a tile coloured from its id.</summary>
     Private Function DrawTile(effect As JToken) As Byte()
         Dim id = CInt(effect("id"))
+        SyncLock drawing
+            Return DrawTile(id, CStr(effect("name")))
+        End SyncLock
+    End Function
+
+    Private Function DrawTile(id As Integer, name As String) As Byte()
         Using tile As New Bitmap(300, 400)
             Using g = Graphics.FromImage(tile)
                 g.Clear(Color.FromArgb(60 + id * 37 Mod 160, 60 + id * 71 Mod 160, 60 + id * 113 Mod 160))
                 Try
                     Using font As New Font(FontFamily.GenericSansSerif, 28, FontStyle.Bold)
-                        g.DrawString(CStr(effect("name")), font, Brushes.White, New RectangleF(0, 0, 300, 400),
+                        g.DrawString(name, font, Brushes.White, New RectangleF(0, 0, 300, 400),
                                      New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center})
                     End Using
                 Catch

@@ -77,12 +77,13 @@ Public NotInheritable Class App
         programs.Add(Me)
         Assert.True(loaded.Wait(30000), "the first window did not open")
         If failure IsNot Nothing Then Throw New Exception("the program failed to start", failure)
+        Ui(Sub() Return)
     End Sub
 
     Private Sub Run()
         Try
             Main = make()
-            AddHandler Main.Load, Sub() loaded.Set()
+            AddHandler Main.HandleCreated, Sub() loaded.Set()
             Application.Run(Main)
         Catch ex As Exception
             failure = ex
@@ -151,6 +152,62 @@ Public NotInheritable Class App
         Return found
     End Function
 
+    ''' <summary>Opens the kiosk from the dashboard's launch button.</summary>
+    Public Function OpenKiosk(dashboard As Form2) As Form3
+        Ui(Sub() dashboard.btnStart.PerformClick())
+        Return Find(Of Form3)()
+    End Function
+
+    ''' <summary>The kiosk's effect tiles, once the expected number are laid out.</summary>
+    Public Shared Function Tiles(kiosk As Form3, count As Integer) As List(Of Panel)
+        Dim found As List(Of Panel) = Nothing
+        WaitFor(Function()
+                    found = kiosk.flowLayoutImages.Controls.Cast(Of Control)().SelectMany(Function(row) row.Controls.OfType(Of Panel)()).ToList()
+                    Return found.Count = count
+                End Function, count & " tiles")
+        Return found
+    End Function
+
+    ''' <summary>A click on the control, as a tap on the touch screen gives.</summary>
+    Public Sub Tap(target As Control)
+        Ui(Sub() GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {EventArgs.Empty}))
+    End Sub
+
+    ''' <summary>A private field of the program's object.</summary>
+    Public Shared Function Field(target As Object, name As String) As Object
+        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target)
+    End Function
+
+    ''' <summary>A small one-colour image file in the test home.</summary>
+    Public Shared Function MakeImage(name As String, format As Imaging.ImageFormat, Optional size As Size = Nothing) As String
+        Dim file As String = Path.Combine(Home, name)
+        Directory.CreateDirectory(Home)
+        Using bmp As New Bitmap(If(size.IsEmpty, 40, size.Width), If(size.IsEmpty, 30, size.Height))
+            Using g = Graphics.FromImage(bmp)
+                g.Clear(Color.SteelBlue)
+            End Using
+            bmp.Save(file, format)
+        End Using
+        Return file
+    End Function
+
+    ''' <summary>Answers the open-file dialog with the path, as a user typing it and pressing Open.</summary>
+    Public Shared Sub PickFile(file As String)
+        Dim dialogForm As Form = Nothing
+        WaitFor(Function()
+                    dialogForm = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm")
+                    Return dialogForm IsNot Nothing
+                End Function, "the file dialog")
+        Dim dialog As Object = Field(dialogForm, "owner")
+        Dim nameBox = CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), ComboBox)
+        Dim openButton = CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), Button)
+        dialogForm.BeginInvoke(New Action(Sub()
+                                              nameBox.Text = file
+                                              openButton.PerformClick()
+                                          End Sub))
+        WaitFor(Function() Not dialogForm.Visible, "the file dialog to close")
+    End Sub
+
     ''' <summary>Waits for a MessageBox, closes it and returns its text.</summary>
     Public Shared Function CloseMessageBox() As String
         Dim box As Form = Nothing
@@ -160,6 +217,7 @@ Public NotInheritable Class App
                 End Function, "a MessageBox")
         Dim text As String = CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
         box.Invoke(Sub() box.Close())
+        WaitFor(Function() Not Application.OpenForms.Cast(Of Form)().Contains(box), "the MessageBox to close")
         Return text
     End Function
 
@@ -176,10 +234,14 @@ Public NotInheritable Class App
         Return True
     End Function
 
+    ''' <summary>
+    ''' Ends the program. A quit posted while a closed MessageBox's loop is still unwinding ends
+    ''' only that loop, so the quit is posted again until the program's own loop has ended.
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        If Not ended.IsSet Then
+        Dim until As DateTime = DateTime.Now.AddSeconds(10)
+        While Not ended.Wait(200) AndAlso DateTime.Now < until
             marshal.BeginInvoke(New Action(Sub() Application.Exit()))
-            HasExited(10)
-        End If
+        End While
     End Sub
 End Class
