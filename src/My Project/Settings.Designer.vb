@@ -17,6 +17,17 @@ Namespace My
             End Get
         End Property
 
+        ''' <summary>
+        ''' Mono saves a setting that still holds its default as an empty value, which a String or
+        ''' Color setting then reads back as empty; giving each its own value before a save keeps
+        ''' the defaults.
+        ''' </summary>
+        Private Sub KeepDefaultsWhenSaving(sender As Object, e As Global.System.ComponentModel.CancelEventArgs) Handles MyBase.SettingsSaving
+            For Each setting As Global.System.Configuration.SettingsProperty In Properties
+                Me(setting.Name) = Me(setting.Name)
+            Next
+        End Sub
+
         <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("https://booth-api.example")>
         Public Property ApiBaseUrl() As String
             Get

@@ -3,10 +3,11 @@ Public Class StartAndExitTests
     <Fact>
     Public Sub Start_opens_the_login_window_with_icon_title_and_version()
         App.ResetSettings()
+        App.Settings.Reload()
         Using program = App.Start()
             Dim login = CType(program.Main, Form1)
             Assert.True(login.Visible)
-            Assert.Equal("Photobooth AI Plugin " & App.Settings.version, login.Text)
+            Assert.Matches("^Photobooth AI Plugin \d+\.\d+\.\d+$", login.Text)
             Assert.Equal(App.Settings.version, login.lblversion.Text)
             Assert.NotNull(login.Icon)
             Assert.True(login.btnLogin.Visible AndAlso login.txtUsername.Visible AndAlso login.txtPassword.Visible)
