@@ -91,7 +91,9 @@ Public Module Backend
                 Dim effect = FindEffect(data, CInt(Val(Path.GetFileNameWithoutExtension(route))))
                 If effect Is Nothing Then Throw New Refusal(404, "Unknown image.")
                 response.ContentType = "image/jpeg"
-                body = DrawTile(effect)
+                SyncLock drawing
+                    body = DrawTile(CInt(effect("id")), CStr(effect("name")))
+                End SyncLock
             ElseIf route.StartsWith("/process-image/") Then
                 body = Await ProcessAsync(request, data, Uri.UnescapeDataString(route.Substring("/process-image/".Length)))
                 response.ContentType = "application/octet-stream"
@@ -131,13 +133,6 @@ Public Module Backend
     Private ReadOnly drawing As New Object()
 
     ''' <summary>The effect's name on a tile coloured from its id.</summary>
-    Private Function DrawTile(effect As JToken) As Byte()
-        Dim id = CInt(effect("id"))
-        SyncLock drawing
-            Return DrawTile(id, CStr(effect("name")))
-        End SyncLock
-    End Function
-
     Private Function DrawTile(id As Integer, name As String) As Byte()
         Using tile As New Bitmap(300, 400)
             Using g = Graphics.FromImage(tile)
