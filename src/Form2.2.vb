@@ -67,13 +67,13 @@ Partial Public Class Form2
         ' Navigate runs before they exist.
         If pnlPageKioskFlow IsNot Nothing Then pnlPageKioskFlow.Visible = (category = "Kiosk")
         If pnlPageGallery IsNot Nothing Then pnlPageGallery.Visible = (category = "Gallery")
-        If pnlPageAppearance IsNot Nothing Then pnlPageAppearance.Visible = False
+        If pnlPageAppearance IsNot Nothing Then pnlPageAppearance.Visible = (category = "Appearance")
         If pnlPageSecurity IsNot Nothing Then pnlPageSecurity.Visible = False
 
         ' Highlight colour is the same (49, 50, 68) used for the URL field background.
         btnNavEvent.BackColor = If(category = "Settings", Color.FromArgb(49, 50, 68), Color.Transparent)
         btnNavDesign.BackColor = If(category = "Kiosk", Color.FromArgb(49, 50, 68), Color.Transparent)
-        btnNavButtons.BackColor = Color.Transparent
+        btnNavButtons.BackColor = If(category = "Appearance", Color.FromArgb(49, 50, 68), Color.Transparent)
         btnNavLimit.BackColor = Color.Transparent
         ' Kiosk highlights both btnNavDesign and btnNavKioskFlow.
         If btnNavKioskFlow IsNot Nothing Then btnNavKioskFlow.BackColor = If(category = "Kiosk", Color.FromArgb(49, 50, 68), Color.Transparent)

@@ -347,8 +347,8 @@ Partial Public Class Form2
             ' If both requests fail, events stays Nothing and the list is left empty.
             If events IsNot Nothing Then
                 For Each eventInfo In events
-                    ' Entries that lack an id or a name are skipped.
-                    If eventInfo.ContainsKey("id") AndAlso eventInfo.ContainsKey("name") Then
+                    ' Entries that lack an id, a name or a count are skipped.
+                    If eventInfo.ContainsKey("id") AndAlso eventInfo.ContainsKey("name") AndAlso eventInfo.ContainsKey("count") Then
                         Dim eventId = Convert.ToInt32(eventInfo("id"))
                         Dim eventName = eventInfo("name").ToString()
                         Dim eventCounts = eventInfo("count").ToString()

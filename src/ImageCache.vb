@@ -53,7 +53,8 @@ Public Class ImageCache
             If IsCacheValid(cacheFilePath) Then
                 Dim loadedImage = LoadImageFromCacheAsImage(cacheFilePath)
                 If pictureBox IsNot Nothing Then
-                    pictureBox.Image = loadedImage
+                    ' The box gets its own copy, as on the download path.
+                    pictureBox.Image = New Bitmap(loadedImage)
                 End If
                 Return loadedImage
             End If

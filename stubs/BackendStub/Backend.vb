@@ -68,7 +68,12 @@ Public Module Backend
                 json = New JObject From {{"credit", user("credit")}}
             ElseIf route = "/events" Then
                 json = New JArray(AskingUser(data, q)("events").Select(
-                    Function(ev) New JObject From {{"id", ev("id")}, {"name", ev("name")}, {"count", ev("effects").Count()}}))
+                    Function(ev)
+                        Dim entry As New JObject From {{"id", ev("id")}, {"name", ev("name")}}
+                        ' An event listed without its effects is sent without a count.
+                        If ev("effects") IsNot Nothing Then entry("count") = ev("effects").Count()
+                        Return entry
+                    End Function))
             ElseIf route = "/images" Then
                 Dim ev = AskingUser(data, q)("events").FirstOrDefault(Function(e) CStr(e("id")) = q("event_id"))
                 If ev Is Nothing Then Throw New Refusal(404, "Unknown event.")

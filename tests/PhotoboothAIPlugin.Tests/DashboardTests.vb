@@ -38,6 +38,18 @@ Public Class DashboardTests
     End Sub
 
     <Fact>
+    Public Sub Dashboard_skips_an_event_sent_without_its_effect_count()
+        App.ResetSettings()
+        Using program = App.Start()
+            program.LogIn("alice", "wonderland")
+            Dim dashboard = App.Find(Of Form2)()
+            App.WaitFor(Function() dashboard.cmbEvents.Items.Count > 0, "the events")
+            Assert.Equal({"Gala"}, EventNames(dashboard))
+            Assert.Equal("No of Effect: 2", dashboard.lblEffects.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Exit_button_of_the_dashboard_ends_the_program_and_saves_pending_settings()
         App.ResetSettings()
         Using program = App.Start()

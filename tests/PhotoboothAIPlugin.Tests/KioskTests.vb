@@ -31,6 +31,14 @@ Public Class KioskTests
                 App.WaitFor(Function() Named(tiles, effect).Image.Width = 300, effect & "'s image")
             Next
             Assert.Equal(3, Directory.GetFiles(Path.Combine(Application.UserAppDataPath, "ImageCache"), "*.jpg").Length)
+            ' From the cache, a box gets its own copy: the caller may dispose the image returned.
+            Dim comic = Named(tiles, "Comic").Parent.Tag
+            Dim box As PictureBox = Nothing
+            program.Ui(Sub()
+                           box = New PictureBox()
+                           ImageCache.LoadImageAsyncReturnImage(box, comic.imageType, comic.imageUrl, comic.Id).Result.Dispose()
+                       End Sub)
+            Assert.Equal(300, box.Image.Width)
 
             program.Tap(Named(tiles, "Anime"))
             App.Settings.Reload()

@@ -10,6 +10,10 @@ Public Class SettingsTests
         Dim loading As String = App.MakeImage("loading.png", ImageFormat.Png, New Size(24, 18))
         Using program = App.Start()
             Dim dashboard = program.OpenDashboard()
+            program.Tap(dashboard.btnNavButtons)
+            Assert.True(CType(App.Field(dashboard, "pnlPageAppearance"), Panel).Visible)
+            Assert.False(dashboard.pnlPageEvent.Visible)
+            Assert.Equal(Color.FromArgb(49, 50, 68), dashboard.btnNavButtons.BackColor)
             program.Ui(Sub()
                            dashboard.txtClosePasscode.Text = "9999"
                            dashboard.btnNavDesign.PerformClick()
