@@ -424,9 +424,10 @@ Partial Public Class Form2
     End Sub
 
     Private Sub UpdateCloseBtnPreview(path As String)
+        Dim previous = picCloseBtnPreview.Image
         Try
             If Not String.IsNullOrEmpty(path) AndAlso System.IO.File.Exists(path) Then
-                picCloseBtnPreview.Image = Image.FromFile(path)
+                picCloseBtnPreview.Image = Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(path)))
             Else
                 ' Use embedded resource as fallback
                 picCloseBtnPreview.Image = My.Resources.btnclose
@@ -438,6 +439,7 @@ Partial Public Class Form2
                 picCloseBtnPreview.Image = Nothing
             End Try
         End Try
+        previous?.Dispose()
     End Sub
 
 #End Region
@@ -448,7 +450,9 @@ Partial Public Class Form2
         Dim path As String = SelectImageFile("Select Background Image")
         If Not String.IsNullOrEmpty(path) Then
             Try
-                bgPreviewBox.Image = Image.FromFile(path)
+                Dim previous = bgPreviewBox.Image
+                bgPreviewBox.Image = Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(path)))
+                previous?.Dispose()
                 My.Settings.backgroundImage = path
                 SaveSettingsDelayed()
             Catch ex As Exception
@@ -469,7 +473,9 @@ Partial Public Class Form2
         Dim path As String = SelectImageFile("Select Splash Image")
         If Not String.IsNullOrEmpty(path) Then
             Try
-                splashPreviewBox.Image = Image.FromFile(path)
+                Dim previous = splashPreviewBox.Image
+                splashPreviewBox.Image = Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(path)))
+                previous?.Dispose()
                 My.Settings.splashImagePath = path
                 SaveSettingsDelayed()
             Catch ex As Exception
@@ -493,7 +499,9 @@ Partial Public Class Form2
         Dim path As String = SelectImageFile("Select Loading Image")
         If Not String.IsNullOrEmpty(path) Then
             Try
-                loadingPreviewBox.Image = Image.FromFile(path)
+                Dim previous = loadingPreviewBox.Image
+                loadingPreviewBox.Image = Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(path)))
+                previous?.Dispose()
                 My.Settings.loadingImagePath = path
                 SaveSettingsDelayed()
             Catch ex As Exception
@@ -512,7 +520,9 @@ Partial Public Class Form2
         Dim path As String = SelectImageFile("Select No Effect Default Image")
         If Not String.IsNullOrEmpty(path) Then
             Try
-                noEffectPreviewBox.Image = Image.FromFile(path)
+                Dim previous = noEffectPreviewBox.Image
+                noEffectPreviewBox.Image = Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(path)))
+                previous?.Dispose()
                 My.Settings.noEffectImagePath = path
                 SaveSettingsDelayed()
             Catch ex As Exception

@@ -79,7 +79,9 @@ Partial Public Class Form2
 
         If Not String.IsNullOrEmpty(sourcePath) Then
             Try
-                preview.Image = Image.FromFile(sourcePath)
+                Dim previous = preview.Image
+                preview.Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(sourcePath)))
+                previous?.Dispose()
                 assignSetting(sourcePath)
                 ' All three flags are recomputed, because a newly chosen image may be the first
                 ' usable icon for its button.
@@ -96,17 +98,19 @@ Partial Public Class Form2
     ''' preview blank instead of throwing.
     ''' </summary>
     Private Sub UpdateKioskButtonPreview(preview As PictureBox, path As String)
+        Dim previous = preview?.Image
         Try
             If preview Is Nothing Then Return
 
             If Not String.IsNullOrEmpty(path) AndAlso File.Exists(path) Then
-                preview.Image = Image.FromFile(path)
+                preview.Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(path)))
             Else
                 preview.Image = Nothing
             End If
         Catch
             If preview IsNot Nothing Then preview.Image = Nothing
         End Try
+        previous?.Dispose()
     End Sub
 
     ''' <summary>
@@ -128,9 +132,10 @@ Partial Public Class Form2
     ''' blank preview if even that fails.
     ''' </summary>
     Private Sub UpdateNoEffectPreview(path As String)
+        Dim previous = noEffectPreviewBox.Image
         Try
             If Not String.IsNullOrEmpty(path) AndAlso File.Exists(path) Then
-                noEffectPreviewBox.Image = Image.FromFile(path)
+                noEffectPreviewBox.Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(path)))
             Else
                 noEffectPreviewBox.Image = My.Resources.noeffect
             End If
@@ -141,12 +146,14 @@ Partial Public Class Form2
                 noEffectPreviewBox.Image = Nothing
             End Try
         End Try
+        previous?.Dispose()
     End Sub
 
     Private Sub UpdateLoadingPreview(path As String)
+        Dim previous = loadingPreviewBox.Image
         Try
             If Not String.IsNullOrEmpty(path) AndAlso File.Exists(path) Then
-                loadingPreviewBox.Image = Image.FromFile(path)
+                loadingPreviewBox.Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(path)))
             Else
                 loadingPreviewBox.Image = My.Resources.Rolling_1x_1_0s_200px_200px
             End If
@@ -157,6 +164,7 @@ Partial Public Class Form2
                 loadingPreviewBox.Image = Nothing
             End Try
         End Try
+        previous?.Dispose()
     End Sub
 
     ''' <summary>

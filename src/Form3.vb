@@ -1473,6 +1473,7 @@ Public Class Form3
             _autoStartCts?.Cancel()
             _cancellationTokenSource?.Cancel()
             DisposeLoadedImages()
+            Timer1.Dispose()
         Catch
         End Try
         MyBase.OnFormClosed(e)

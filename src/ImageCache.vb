@@ -271,8 +271,8 @@ Public Class ImageCache
         Dim config As JObject
         Try
             ' Once stored, the same task is awaited by every later call, so the service config is
-            ' requested at most once per process.
-            If _configTask Is Nothing Then
+            ' requested once per process, or again after a request that failed.
+            If _configTask Is Nothing OrElse _configTask.IsFaulted OrElse _configTask.IsCanceled Then
                 _configTask = ApiService.GetServiceConfigAsync() ' Create and start the task if it doesn't exist
             End If
             config = Await _configTask
