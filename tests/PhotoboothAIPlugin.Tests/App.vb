@@ -103,9 +103,13 @@ Public NotInheritable Class App
         Return New App(Function() New Form4 With {.imagePath = photo})
     End Function
 
-    ''' <summary>Types the name and password into the login window and presses Login.</summary>
+    ''' <summary>
+    ''' Types the name and password into the login window and presses Login, once a login before
+    ''' it has given the button back.
+    ''' </summary>
     Public Sub LogIn(username As String, password As String, Optional remember As Boolean = False)
         Dim login = CType(Main, Form1)
+        WaitFor(Function() login.btnLogin.Enabled, "the Login button")
         Ui(Sub()
                login.txtUsername.Text = username
                login.txtPassword.Text = password

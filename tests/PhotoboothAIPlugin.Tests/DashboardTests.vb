@@ -43,7 +43,7 @@ Public Class DashboardTests
         Using program = App.Start()
             program.LogIn("alice", "wonderland")
             Dim dashboard = App.Find(Of Form2)()
-            App.WaitFor(Function() dashboard.cmbEvents.Items.Count > 0, "the events")
+            App.WaitFor(Function() dashboard.cmbEvents.SelectedIndex = 0, "the first event chosen")
             Assert.Equal({"Gala"}, EventNames(dashboard))
             Assert.Equal("No of Effect: 2", dashboard.lblEffects.Text)
         End Using

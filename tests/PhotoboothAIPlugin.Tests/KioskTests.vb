@@ -119,6 +119,7 @@ Public Class KioskTests
             AnswerPasscode("4321")
             App.WaitFor(Function() kiosk.IsDisposed, "the kiosk to close")
             Dim back = App.Find(Of Form2)()
+            App.WaitFor(Function() back.cmbEvents.SelectedIndex >= 0, "the dashboard's events")
 
             App.Settings.closePasscode = ""
             kiosk = program.OpenKiosk(back)
