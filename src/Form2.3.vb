@@ -427,7 +427,7 @@ Partial Public Class Form2
         Dim previous = picCloseBtnPreview.Image
         Try
             If Not String.IsNullOrEmpty(path) AndAlso System.IO.File.Exists(path) Then
-                picCloseBtnPreview.Image = Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(path)))
+                picCloseBtnPreview.Image = ReadImageFile(path)
             Else
                 ' Use embedded resource as fallback
                 picCloseBtnPreview.Image = My.Resources.btnclose
@@ -451,7 +451,7 @@ Partial Public Class Form2
         If Not String.IsNullOrEmpty(path) Then
             Try
                 Dim previous = bgPreviewBox.Image
-                bgPreviewBox.Image = Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(path)))
+                bgPreviewBox.Image = ReadImageFile(path)
                 previous?.Dispose()
                 My.Settings.backgroundImage = path
                 SaveSettingsDelayed()
@@ -474,7 +474,7 @@ Partial Public Class Form2
         If Not String.IsNullOrEmpty(path) Then
             Try
                 Dim previous = splashPreviewBox.Image
-                splashPreviewBox.Image = Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(path)))
+                splashPreviewBox.Image = ReadImageFile(path)
                 previous?.Dispose()
                 My.Settings.splashImagePath = path
                 SaveSettingsDelayed()
@@ -500,7 +500,7 @@ Partial Public Class Form2
         If Not String.IsNullOrEmpty(path) Then
             Try
                 Dim previous = loadingPreviewBox.Image
-                loadingPreviewBox.Image = Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(path)))
+                loadingPreviewBox.Image = ReadImageFile(path)
                 previous?.Dispose()
                 My.Settings.loadingImagePath = path
                 SaveSettingsDelayed()
@@ -521,7 +521,7 @@ Partial Public Class Form2
         If Not String.IsNullOrEmpty(path) Then
             Try
                 Dim previous = noEffectPreviewBox.Image
-                noEffectPreviewBox.Image = Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(path)))
+                noEffectPreviewBox.Image = ReadImageFile(path)
                 previous?.Dispose()
                 My.Settings.noEffectImagePath = path
                 SaveSettingsDelayed()

@@ -80,7 +80,7 @@ Partial Public Class Form2
         If Not String.IsNullOrEmpty(sourcePath) Then
             Try
                 Dim previous = preview.Image
-                preview.Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(sourcePath)))
+                preview.Image = ReadImageFile(sourcePath)
                 previous?.Dispose()
                 assignSetting(sourcePath)
                 ' All three flags are recomputed, because a newly chosen image may be the first
@@ -93,6 +93,11 @@ Partial Public Class Form2
         End If
     End Sub
 
+    ''' <summary>The image in the file, read whole so that the file is not kept open.</summary>
+    Private Shared Function ReadImageFile(path As String) As Image
+        Return Image.FromStream(New MemoryStream(File.ReadAllBytes(path)))
+    End Function
+
     ''' <summary>
     ''' A missing preview box is ignored, and a path that does not exist or fails to load leaves the
     ''' preview blank instead of throwing.
@@ -103,7 +108,7 @@ Partial Public Class Form2
             If preview Is Nothing Then Return
 
             If Not String.IsNullOrEmpty(path) AndAlso File.Exists(path) Then
-                preview.Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(path)))
+                preview.Image = ReadImageFile(path)
             Else
                 preview.Image = Nothing
             End If
@@ -135,7 +140,7 @@ Partial Public Class Form2
         Dim previous = noEffectPreviewBox.Image
         Try
             If Not String.IsNullOrEmpty(path) AndAlso File.Exists(path) Then
-                noEffectPreviewBox.Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(path)))
+                noEffectPreviewBox.Image = ReadImageFile(path)
             Else
                 noEffectPreviewBox.Image = My.Resources.noeffect
             End If
@@ -153,7 +158,7 @@ Partial Public Class Form2
         Dim previous = loadingPreviewBox.Image
         Try
             If Not String.IsNullOrEmpty(path) AndAlso File.Exists(path) Then
-                loadingPreviewBox.Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(path)))
+                loadingPreviewBox.Image = ReadImageFile(path)
             Else
                 loadingPreviewBox.Image = My.Resources.Rolling_1x_1_0s_200px_200px
             End If

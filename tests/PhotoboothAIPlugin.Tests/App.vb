@@ -118,11 +118,14 @@ Public NotInheritable Class App
            End Sub)
     End Sub
 
-    ''' <summary>Logs in as the stand-in's user "demo" and returns the dashboard once it is filled.</summary>
-    Public Function OpenDashboard() As Form2
-        LogIn("demo", "demo1234")
+    ''' <summary>
+    ''' Logs in as a user of the stand-in ("demo" unless named) and returns the dashboard once its
+    ''' credit is shown and an event is chosen.
+    ''' </summary>
+    Public Function OpenDashboard(Optional username As String = "demo", Optional password As String = "demo1234") As Form2
+        LogIn(username, password)
         Dim dashboard = Find(Of Form2)()
-        WaitFor(Function() dashboard.cmbEvents.Items.Count > 0 AndAlso dashboard.lblCredit.Text <> "Credit: 0", "the dashboard's data")
+        WaitFor(Function() dashboard.cmbEvents.SelectedIndex >= 0 AndAlso dashboard.lblCredit.Text <> "Credit: 0", "the dashboard's data")
         Return dashboard
     End Function
 

@@ -41,9 +41,7 @@ Public Class DashboardTests
     Public Sub Dashboard_skips_an_event_sent_without_its_effect_count()
         App.ResetSettings()
         Using program = App.Start()
-            program.LogIn("alice", "wonderland")
-            Dim dashboard = App.Find(Of Form2)()
-            App.WaitFor(Function() dashboard.cmbEvents.SelectedIndex = 0, "the first event chosen")
+            Dim dashboard = program.OpenDashboard("alice", "wonderland")
             Assert.Equal({"Gala"}, EventNames(dashboard))
             Assert.Equal("No of Effect: 2", dashboard.lblEffects.Text)
         End Using
