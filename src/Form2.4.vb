@@ -1,7 +1,6 @@
 Imports System.Drawing.Imaging
 Imports System.IO
 Imports Newtonsoft.Json.Linq
-Imports Photobooth_AI_Plugin.SoundBehaviorHelper
 Imports System.Reflection
 
 Partial Public Class Form2

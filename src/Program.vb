@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Net.Http
-Imports System.Text.Json
 Imports System.Security.Cryptography
 Imports System.Net
 

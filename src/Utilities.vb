@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Net.Http
 Imports System.Text
-Imports System.Text.Json
 Imports System.Security.Cryptography
 Imports System.Windows.Forms
 
