@@ -17,7 +17,7 @@ Public Class Form3
     Private imageCacheDir As String
     Private selectedImageId As Integer = -1
     Private selectedPictureBox As PictureBox = Nothing
-    Private WithEvents Timer1 As New Timer
+    Private WithEvents boothWatchTimer As New Timer
     ''' <summary>
     ''' Starts as True so the first Start title seen raises the kiosk.
     ''' </summary>
@@ -143,8 +143,8 @@ Public Class Form3
             Me.ResumeLayout()
         End Try
 
-        Timer1.Interval = 1000
-        Timer1.Start()
+        boothWatchTimer.Interval = 1000
+        boothWatchTimer.Start()
 
         If My.Settings.set_closeButton Then
             CreateCloseButton()
@@ -164,7 +164,7 @@ Public Class Form3
     End Sub
     Private Sub ApplyStartButtonSettings()
         Try
-            If Button1 Is Nothing Then Return
+            If btnStart Is Nothing Then Return
 
             Dim buttonX As Integer = 0
             Dim buttonY As Integer = 777
@@ -183,13 +183,13 @@ Public Class Form3
             Catch
             End Try
 
-            Button1.AutoSize = False
-            Button1.Dock = DockStyle.None
-            Button1.Anchor = AnchorStyles.Top Or AnchorStyles.Left
-            Button1.Text = buttonText
-            Button1.Size = New Size(buttonWidth, buttonHeight)
-            Button1.Location = New Point(buttonX, buttonY)
-            Button1.BringToFront()
+            btnStart.AutoSize = False
+            btnStart.Dock = DockStyle.None
+            btnStart.Anchor = AnchorStyles.Top Or AnchorStyles.Left
+            btnStart.Text = buttonText
+            btnStart.Size = New Size(buttonWidth, buttonHeight)
+            btnStart.Location = New Point(buttonX, buttonY)
+            btnStart.BringToFront()
         Catch
         End Try
     End Sub
@@ -418,8 +418,8 @@ Public Class Form3
             Me.Controls.Add(picSplashScreen)
             picSplashScreen.BringToFront()
 
-            If Not Button1 Is Nothing Then
-                Button1.Visible = False
+            If Not btnStart Is Nothing Then
+                btnStart.Visible = False
             End If
 
         Catch ex As Exception
@@ -440,8 +440,8 @@ Public Class Form3
             flowLayoutImages.Visible = False
         End If
 
-        If Button1 IsNot Nothing Then
-            Button1.Visible = False
+        If btnStart IsNot Nothing Then
+            btnStart.Visible = False
         End If
 
         If panelKioskMenu IsNot Nothing Then
@@ -655,8 +655,8 @@ Public Class Form3
             flowLayoutImages.Visible = False
         End If
 
-        If Button1 IsNot Nothing Then
-            Button1.Visible = False
+        If btnStart IsNot Nothing Then
+            btnStart.Visible = False
         End If
 
         If panelKioskMenu IsNot Nothing Then
@@ -687,9 +687,9 @@ Public Class Form3
             flowLayoutImages.BringToFront()
         End If
 
-        If Button1 IsNot Nothing Then
-            Button1.Visible = True
-            Button1.BringToFront()
+        If btnStart IsNot Nothing Then
+            btnStart.Visible = True
+            btnStart.BringToFront()
         End If
 
         If picClose IsNot Nothing Then
@@ -707,9 +707,9 @@ Public Class Form3
     ''' Polls every second for a dslrBooth or LumaBooth window and reacts to its Start or Capture
     ''' title.
     ''' </summary>
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles boothWatchTimer.Tick
         Try
-            Dim dslrBoothProcessNameStart As New List(Of String) From {
+            Dim dslrBoothStartTitles As New List(Of String) From {
                 "dslrBooth - Start",
                 "dslrBooth - Iniciar",
                 "dslrBooth - Inicio",
@@ -720,7 +720,7 @@ Public Class Form3
                 "LumaBooth (dslrbooth) - Inicio",
                 "LumaBooth (dslrbooth) - Dmarrer"
             }
-            Dim dslrBoothProcessNameCapture As New List(Of String) From {
+            Dim dslrBoothCaptureTitles As New List(Of String) From {
                 "dslrBooth - Capture",
                 "dslrBooth - Capturar",
                 "dslrBooth - Captura",
@@ -743,8 +743,8 @@ Public Class Form3
                     If Not String.IsNullOrEmpty(windowTitle) Then
                         ' Titles are matched as case-insensitive substrings, so any language or
                         ' prefix variant listed here counts.
-                        Dim isStart As Boolean = dslrBoothProcessNameStart.Any(Function(t) windowTitle.IndexOf(t, StringComparison.OrdinalIgnoreCase) >= 0)
-                        Dim isCapture As Boolean = dslrBoothProcessNameCapture.Any(Function(t) windowTitle.IndexOf(t, StringComparison.OrdinalIgnoreCase) >= 0)
+                        Dim isStart As Boolean = dslrBoothStartTitles.Any(Function(t) windowTitle.IndexOf(t, StringComparison.OrdinalIgnoreCase) >= 0)
+                        Dim isCapture As Boolean = dslrBoothCaptureTitles.Any(Function(t) windowTitle.IndexOf(t, StringComparison.OrdinalIgnoreCase) >= 0)
 
                         If isStart Then
                             ' isChecking turns the splash-and-raise step into a one-shot per
@@ -761,18 +761,17 @@ Public Class Form3
                                         Me.WindowState = FormWindowState.Normal
                                     End If
 
-                                    Dim fgThread As Integer = 0
-                                    Dim fgProcessId As Integer = GetWindowThreadProcessId(GetForegroundWindow(), fgThread)
+                                    Dim fgProcessId As Integer = 0
+                                    Dim fgThreadId As Integer = GetWindowThreadProcessId(GetForegroundWindow(), fgProcessId)
                                     Dim myThread As Integer = GetCurrentThreadId()
 
                                     ' GetWindowThreadProcessId returns the thread id of the
-                                    ' foreground window, so fgProcessId holds a thread id here.
-                                    ' Attaching input to that thread lets SetForegroundWindow take
-                                    ' focus from another application.
-                                    If fgProcessId <> 0 AndAlso myThread <> 0 Then
-                                        AttachThreadInput(fgProcessId, myThread, True)
+                                    ' foreground window. Attaching input to that thread lets
+                                    ' SetForegroundWindow take focus from another application.
+                                    If fgThreadId <> 0 AndAlso myThread <> 0 Then
+                                        AttachThreadInput(fgThreadId, myThread, True)
                                         SetForegroundWindow(Me.Handle)
-                                        AttachThreadInput(fgProcessId, myThread, False)
+                                        AttachThreadInput(fgThreadId, myThread, False)
                                     Else
                                         SetForegroundWindow(Me.Handle)
                                     End If
@@ -840,10 +839,10 @@ Public Class Form3
                     Dim imgSubType As String = If(row.ContainsKey("ai_type") AndAlso row("ai_type") IsNot Nothing, row("ai_type").ToString(), "")
                     Dim imgName As String = If(row.ContainsKey("name") AndAlso row("name") IsNot Nothing, row("name").ToString(), "")
                     Dim imgUrl As String = If(row.ContainsKey("image") AndAlso row("image") IsNot Nothing, row("image").ToString(), "")
-                    Dim imgPass As String = If(row.ContainsKey("passw") AndAlso row("passw") IsNot Nothing, row("passw").ToString(), "")
+                    Dim imgToken As String = If(row.ContainsKey("passw") AndAlso row("passw") IsNot Nothing, row("passw").ToString(), "")
                     Dim thumbPath As String = If(row.ContainsKey("thumbnail") AndAlso row("thumbnail") IsNot Nothing, row("thumbnail").ToString(), "")
 
-                    Dim imgContainer As Panel = CreateImageContainer(imgId, imgType, imgSubType, imgName, imgUrl, imgPass, thumbPath)
+                    Dim imgContainer As Panel = CreateImageContainer(imgId, imgType, imgSubType, imgName, imgUrl, imgToken, thumbPath)
                     tilePanels.Add(imgContainer)
                 End If
             Next
@@ -1093,8 +1092,8 @@ Public Class Form3
             If My.Settings.EventID = 0 OrElse String.IsNullOrEmpty(My.Settings.CurrentUsername) OrElse My.Settings.UserID = 0 Then
                 MessageBox.Show("Please login and select an event first.", "No Event Selected", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Me.Close()
-                Dim loginForm As New Form2()
-                loginForm.Show()
+                Dim settingsForm As New Form2()
+                settingsForm.Show()
                 Return
             End If
 
@@ -1319,7 +1318,7 @@ Public Class Form3
             Dim tagData = picBox.Tag
             selectedImageId = tagData.Id
 
-            ' Save image password and imageType to settings
+            ' Save image token and imageType to settings
             Try
                 ' The token and types are persisted immediately, so the selected effect is
                 ' available from settings.
@@ -1357,7 +1356,7 @@ Public Class Form3
         End Try
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btnStart.Click
         Try
             ' Check if an image is selected
             If selectedPictureBox Is Nothing Then
@@ -1473,7 +1472,7 @@ Public Class Form3
             _autoStartCts?.Cancel()
             _cancellationTokenSource?.Cancel()
             DisposeLoadedImages()
-            Timer1.Dispose()
+            boothWatchTimer.Dispose()
         Catch
         End Try
         MyBase.OnFormClosed(e)
@@ -1527,7 +1526,7 @@ Public Class Form3
     Private Function BringDslrBoothToFront(Optional autoStart As Boolean = False, Optional suppressMissingMessage As Boolean = False) As Boolean
         Try
             ' Find dslrBooth process
-            Dim dslrBoothProcessNames As New List(Of String) From {
+            Dim dslrBoothStartTitles As New List(Of String) From {
                 "dslrBooth - Start",
                 "dslrBooth - Iniciar",
                 "dslrBooth - Inicio",
@@ -1551,20 +1550,20 @@ Public Class Form3
                 ' Loop through each process and check window title
                 For Each proc As Process In processes
                     Dim windowTitle As String = proc.MainWindowTitle
-                    If Not String.IsNullOrEmpty(windowTitle) AndAlso IsMatchingWindowTitle(windowTitle, dslrBoothProcessNames) Then
+                    If Not String.IsNullOrEmpty(windowTitle) AndAlso IsMatchingWindowTitle(windowTitle, dslrBoothStartTitles) Then
                         ' Restore the window if minimized
                         ShowWindow(proc.MainWindowHandle, SW_RESTORE)
 
                         ' Classic Alt+Tab focus trick
                         System.Threading.Thread.Sleep(300)
-                        Dim fgThread As Integer = 0
-                        Dim fgProcessId As Integer = GetWindowThreadProcessId(GetForegroundWindow(), fgThread)
+                        Dim fgProcessId As Integer = 0
+                        Dim fgThreadId As Integer = GetWindowThreadProcessId(GetForegroundWindow(), fgProcessId)
                         Dim myThread As Integer = GetCurrentThreadId()
 
-                        If fgProcessId <> 0 AndAlso myThread <> 0 Then
-                            AttachThreadInput(fgProcessId, myThread, True)
+                        If fgThreadId <> 0 AndAlso myThread <> 0 Then
+                            AttachThreadInput(fgThreadId, myThread, True)
                             SetForegroundWindow(proc.MainWindowHandle)
-                            AttachThreadInput(fgProcessId, myThread, False)
+                            AttachThreadInput(fgThreadId, myThread, False)
                         Else
                             SetForegroundWindow(proc.MainWindowHandle)
                         End If
@@ -1619,7 +1618,7 @@ Public Class Form3
         End Try
     End Sub
     ''' <summary>
-    ''' Closes this form, then shows the login form in its place.
+    ''' Closes this form, then shows the dashboard (Form2) in its place.
     ''' </summary>
     Private Sub CloseToForm2()
         Me.Close()
@@ -1629,18 +1628,18 @@ Public Class Form3
 
     ' Method to update start button color - called when background color is loaded from settings
     Public Sub UpdateStartButtonColor(newColor As Color)
-        If Not Button1 Is Nothing Then
-            Button1.BackColor = newColor
-            Button1.FlatAppearance.BorderColor = newColor
-            Button1.FlatAppearance.MouseDownBackColor = newColor
-            Button1.FlatAppearance.MouseOverBackColor = newColor
+        If Not btnStart Is Nothing Then
+            btnStart.BackColor = newColor
+            btnStart.FlatAppearance.BorderColor = newColor
+            btnStart.FlatAppearance.MouseDownBackColor = newColor
+            btnStart.FlatAppearance.MouseOverBackColor = newColor
         End If
     End Sub
 
     ' Method to update start button text color - called when text color is loaded from settings
     Public Sub UpdateStartButtonTextColor(newColor As Color)
-        If Not Button1 Is Nothing Then
-            Button1.ForeColor = newColor
+        If Not btnStart Is Nothing Then
+            btnStart.ForeColor = newColor
         End If
     End Sub
 

@@ -57,11 +57,11 @@ Public Class KioskTests
         Using program = App.Start()
             Dim kiosk = program.OpenKiosk(program.OpenDashboard())
             program.Tap(Named(App.Tiles(kiosk, 3), "Comic"))
-            program.Ui(Sub() kiosk.Button1.PerformClick())
+            program.Ui(Sub() kiosk.btnStart.PerformClick())
             Assert.Equal("dslrBooth is not running. Please start dslrBooth first.", App.CloseMessageBox())
             App.Settings.creditUsage = "2"
             App.Settings.Save()
-            program.Ui(Sub() kiosk.Button1.PerformClick())
+            program.Ui(Sub() kiosk.btnStart.PerformClick())
             Assert.Equal("Usage limit has been reached.", App.CloseMessageBox())
         End Using
     End Sub

@@ -48,8 +48,8 @@ Public Class SettingsTests
                            reopened.txtStartText.Text = "Tap to start"
                            reopened.txt_btnX.Text = "15"
                        End Sub)
-            Assert.Equal("Tap to start", kiosk.Button1.Text)
-            Assert.Equal(15, kiosk.Button1.Left)
+            Assert.Equal("Tap to start", kiosk.btnStart.Text)
+            Assert.Equal(15, kiosk.btnStart.Left)
         End Using
     End Sub
 End Class
