@@ -20,7 +20,7 @@ Public Class Form4
             Try
                 ' Image.FromFile keeps the file open while the image lives. On failure the
                 ' designer's loading animation stays.
-                Me.PictureBox1.Image = Image.FromFile(My.Settings.loadingImagePath)
+                Me.picLoading.Image = Image.FromFile(My.Settings.loadingImagePath)
             Catch
                 ' Ignore image load errors; leave designer image in place
             End Try
@@ -255,8 +255,8 @@ Public Class Form4
                 Return
             End If
 
-            ' Call the overlay function asynchronously
-            Await OverlayTextOnImageAsync(imagePath)
+            ' Send the capture for processing
+            Await ProcessCaptureAsync(imagePath)
 
         Catch ex As Exception
             UIHelper.ShowError($"Error during form load: {ex.Message}", "Error")
@@ -269,7 +269,7 @@ Public Class Form4
     ''' Every path leaves through the Finally block, so the whole application exits after this runs.
     ''' That includes the no-effect return and each error return.
     ''' </summary>
-    Private Async Function OverlayTextOnImageAsync(imagePath As String) As Task
+    Private Async Function ProcessCaptureAsync(imagePath As String) As Task
         Dim processedImageData As Byte() = Nothing
         Dim tempFilePath As String = Nothing
 
