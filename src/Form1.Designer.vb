@@ -30,12 +30,12 @@ Partial Class Form1
         lblStatus = New Label()
         chkRemember = New CheckBox()
         lblversion = New Label()
-        Label1 = New Label()
-        Label2 = New Label()
-        Label3 = New Label()
-        Label4 = New Label()
-        LinkLabel1 = New LinkLabel()
-        LinkLabel2 = New LinkLabel()
+        lblLoginTitle = New Label()
+        lblLoginPrompt = New Label()
+        lblUsername = New Label()
+        lblPassword = New Label()
+        lnkRegister = New LinkLabel()
+        lnkForgotPassword = New LinkLabel()
         SuspendLayout()
         ' 
         ' txtUsername
@@ -129,69 +129,69 @@ Partial Class Form1
         lblversion.Text = "V"
         lblversion.TextAlign = ContentAlignment.MiddleRight
         ' 
-        ' Label1
+        ' lblLoginTitle
         ' 
-        Label1.AutoSize = True
-        Label1.Font = New Font("Segoe UI", 48F, FontStyle.Bold, GraphicsUnit.Point, CByte(0))
-        Label1.ForeColor = Color.White
-        Label1.Location = New Point(100, 3)
-        Label1.Name = "Label1"
-        Label1.Size = New Size(234, 86)
-        Label1.TabIndex = 7
-        Label1.Text = "LOGIN"
+        lblLoginTitle.AutoSize = True
+        lblLoginTitle.Font = New Font("Segoe UI", 48F, FontStyle.Bold, GraphicsUnit.Point, CByte(0))
+        lblLoginTitle.ForeColor = Color.White
+        lblLoginTitle.Location = New Point(100, 3)
+        lblLoginTitle.Name = "lblLoginTitle"
+        lblLoginTitle.Size = New Size(234, 86)
+        lblLoginTitle.TabIndex = 7
+        lblLoginTitle.Text = "LOGIN"
         ' 
-        ' Label2
+        ' lblLoginPrompt
         ' 
-        Label2.AutoSize = True
-        Label2.Font = New Font("Dubai", 8.999999F, FontStyle.Bold, GraphicsUnit.Point, CByte(0))
-        Label2.ForeColor = Color.White
-        Label2.Location = New Point(110, 89)
-        Label2.Name = "Label2"
-        Label2.Size = New Size(214, 21)
-        Label2.TabIndex = 8
-        Label2.Text = "Please Enter Your Email And Password"
+        lblLoginPrompt.AutoSize = True
+        lblLoginPrompt.Font = New Font("Dubai", 8.999999F, FontStyle.Bold, GraphicsUnit.Point, CByte(0))
+        lblLoginPrompt.ForeColor = Color.White
+        lblLoginPrompt.Location = New Point(110, 89)
+        lblLoginPrompt.Name = "lblLoginPrompt"
+        lblLoginPrompt.Size = New Size(214, 21)
+        lblLoginPrompt.TabIndex = 8
+        lblLoginPrompt.Text = "Please Enter Your Email And Password"
         ' 
-        ' Label3
+        ' lblUsername
         ' 
-        Label3.AutoSize = True
-        Label3.ForeColor = Color.White
-        Label3.Location = New Point(28, 142)
-        Label3.Name = "Label3"
-        Label3.Size = New Size(106, 15)
-        Label3.TabIndex = 9
-        Label3.Text = "Username / Email :"
+        lblUsername.AutoSize = True
+        lblUsername.ForeColor = Color.White
+        lblUsername.Location = New Point(28, 142)
+        lblUsername.Name = "lblUsername"
+        lblUsername.Size = New Size(106, 15)
+        lblUsername.TabIndex = 9
+        lblUsername.Text = "Username / Email :"
         ' 
-        ' Label4
+        ' lblPassword
         ' 
-        Label4.AutoSize = True
-        Label4.ForeColor = Color.White
-        Label4.Location = New Point(28, 199)
-        Label4.Name = "Label4"
-        Label4.Size = New Size(63, 15)
-        Label4.TabIndex = 10
-        Label4.Text = "Password :"
+        lblPassword.AutoSize = True
+        lblPassword.ForeColor = Color.White
+        lblPassword.Location = New Point(28, 199)
+        lblPassword.Name = "lblPassword"
+        lblPassword.Size = New Size(63, 15)
+        lblPassword.TabIndex = 10
+        lblPassword.Text = "Password :"
         ' 
-        ' LinkLabel1
+        ' lnkRegister
         ' 
-        LinkLabel1.AutoSize = True
-        LinkLabel1.LinkColor = Color.Gray
-        LinkLabel1.Location = New Point(25, 340)
-        LinkLabel1.Name = "LinkLabel1"
-        LinkLabel1.Size = New Size(97, 15)
-        LinkLabel1.TabIndex = 11
-        LinkLabel1.TabStop = True
-        LinkLabel1.Text = "Register Account"
+        lnkRegister.AutoSize = True
+        lnkRegister.LinkColor = Color.Gray
+        lnkRegister.Location = New Point(25, 340)
+        lnkRegister.Name = "lnkRegister"
+        lnkRegister.Size = New Size(97, 15)
+        lnkRegister.TabIndex = 11
+        lnkRegister.TabStop = True
+        lnkRegister.Text = "Register Account"
         ' 
-        ' LinkLabel2
+        ' lnkForgotPassword
         ' 
-        LinkLabel2.AutoSize = True
-        LinkLabel2.LinkColor = Color.Gray
-        LinkLabel2.Location = New Point(301, 257)
-        LinkLabel2.Name = "LinkLabel2"
-        LinkLabel2.Size = New Size(94, 15)
-        LinkLabel2.TabIndex = 12
-        LinkLabel2.TabStop = True
-        LinkLabel2.Text = "Forget Password"
+        lnkForgotPassword.AutoSize = True
+        lnkForgotPassword.LinkColor = Color.Gray
+        lnkForgotPassword.Location = New Point(301, 257)
+        lnkForgotPassword.Name = "lnkForgotPassword"
+        lnkForgotPassword.Size = New Size(94, 15)
+        lnkForgotPassword.TabIndex = 12
+        lnkForgotPassword.TabStop = True
+        lnkForgotPassword.Text = "Forget Password"
         ' 
         ' Form1
         ' 
@@ -200,12 +200,12 @@ Partial Class Form1
         BackColor = Color.FromArgb(CByte(54), CByte(54), CByte(54))
         BackgroundImageLayout = ImageLayout.None
         ClientSize = New Size(426, 361)
-        Controls.Add(LinkLabel2)
-        Controls.Add(LinkLabel1)
-        Controls.Add(Label4)
-        Controls.Add(Label3)
-        Controls.Add(Label2)
-        Controls.Add(Label1)
+        Controls.Add(lnkForgotPassword)
+        Controls.Add(lnkRegister)
+        Controls.Add(lblPassword)
+        Controls.Add(lblUsername)
+        Controls.Add(lblLoginPrompt)
+        Controls.Add(lblLoginTitle)
         Controls.Add(lblversion)
         Controls.Add(chkRemember)
         Controls.Add(lblStatus)
@@ -231,10 +231,10 @@ Partial Class Form1
     Friend WithEvents lblStatus As Label
     Friend WithEvents chkRemember As CheckBox
     Friend WithEvents lblversion As Label
-    Friend WithEvents Label1 As Label
-    Friend WithEvents Label2 As Label
-    Friend WithEvents Label3 As Label
-    Friend WithEvents Label4 As Label
-    Friend WithEvents LinkLabel1 As LinkLabel
-    Friend WithEvents LinkLabel2 As LinkLabel
+    Friend WithEvents lblLoginTitle As Label
+    Friend WithEvents lblLoginPrompt As Label
+    Friend WithEvents lblUsername As Label
+    Friend WithEvents lblPassword As Label
+    Friend WithEvents lnkRegister As LinkLabel
+    Friend WithEvents lnkForgotPassword As LinkLabel
 End Class

@@ -57,7 +57,7 @@ Public Class Form1
         ConfigurationManager.SetValue("rememberme", chkRemember.Checked)
     End Sub
 
-    Private Sub LinkLabel1_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
+    Private Sub lnkRegister_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnkRegister.LinkClicked
         Try
             Process.Start(New ProcessStartInfo("https://booth-accounts.example/account/register") With {.UseShellExecute = True})
         Catch ex As Exception
@@ -65,7 +65,7 @@ Public Class Form1
         End Try
     End Sub
 
-    Private Sub LinkLabel2_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel2.LinkClicked
+    Private Sub lnkForgotPassword_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnkForgotPassword.LinkClicked
         Try
             Process.Start(New ProcessStartInfo("https://booth-accounts.example/account/forgot-password") With {.UseShellExecute = True})
         Catch ex As Exception
