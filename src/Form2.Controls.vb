@@ -5,22 +5,22 @@ Partial Class Form2
     Friend WithEvents btnExit As Button
     Friend WithEvents lblCredit As Label
     Friend WithEvents cmbEvents As ComboBox
-    Friend WithEvents Label1 As Label
+    Friend WithEvents lblEventSelection As Label
     Friend WithEvents lblEffects As Label
     Friend WithEvents btnStart As Button
     Friend WithEvents lblversion As Label
-    Friend WithEvents Label3 As Label
+    Friend WithEvents lblDisplayOptions As Label
     Friend WithEvents set_autoStart As CheckBox
     Friend WithEvents set_noEffect As CheckBox
     Friend WithEvents txt_thumbWidth As TextBox
-    Friend WithEvents Label5 As Label
-    Friend WithEvents Label6 As Label
+    Friend WithEvents lblThumbnailSettings As Label
+    Friend WithEvents lblThumbW As Label
     Friend WithEvents txt_thumbHeight As TextBox
     Friend WithEvents set_hideName As CheckBox
-    Friend WithEvents Label2 As Label
+    Friend WithEvents lblTokenLimits As Label
     Friend WithEvents txtCreditLimit As TextBox
     Friend WithEvents btnResetUsage As Button
-    Friend WithEvents Label4 As Label
+    Friend WithEvents lblStartButton As Label
     Friend WithEvents txt_btnX As TextBox
     Friend WithEvents Label7 As Label
     Friend WithEvents txt_btnY As TextBox

@@ -12,20 +12,20 @@ Partial Class Form2
         btnExit = New Button()
         lblCredit = New Label()
         cmbEvents = New ComboBox()
-        Label1 = New Label()
+        lblEventSelection = New Label()
         lblEffects = New Label()
         btnStart = New Button()
         lblversion = New Label()
-        Label3 = New Label()
+        lblDisplayOptions = New Label()
         set_autoStart = New CheckBox()
         set_noEffect = New CheckBox()
         txt_thumbWidth = New TextBox()
-        Label5 = New Label()
-        Label6 = New Label()
+        lblThumbnailSettings = New Label()
+        lblThumbW = New Label()
         txt_thumbHeight = New TextBox()
         set_hideName = New CheckBox()
         txt_btnHeight = New TextBox()
-        Label4 = New Label()
+        lblStartButton = New Label()
         Label7 = New Label()
         Label8 = New Label()
         Label9 = New Label()
@@ -35,7 +35,7 @@ Partial Class Form2
         lblStartText = New Label()
         txtStartText = New TextBox()
         btnResetUsage = New Button()
-        Label2 = New Label()
+        lblTokenLimits = New Label()
         txtCreditLimit = New TextBox()
         lblSplashImage = New Label()
         splashPreviewBox = New PictureBox()
@@ -78,17 +78,17 @@ Partial Class Form2
         lblTimeoutSetting = New Label()
         pnlPageLimits = New Panel()
         pnlPageButtons = New Panel()
-        Label12 = New Label()
-        Label11 = New Label()
+        lblSizeH = New Label()
+        lblPosY = New Label()
         picCloseBtnPreview = New PictureBox()
-        Label10 = New Label()
+        lblCloseButton = New Label()
         btnSelectCloseBtnImage = New Button()
         set_CloseButton = New CheckBox()
         lblCloseBtnTransparency = New Label()
         nudCloseBtnTransparency = New NumericUpDown()
         lblClosePasscode = New Label()
         txtClosePasscode = New TextBox()
-        Label13 = New Label()
+        lblProcessingTimeout = New Label()
         CType(splashPreviewBox, ComponentModel.ISupportInitialize).BeginInit()
         pnlFooter.SuspendLayout()
         pnlEventSection.SuspendLayout()
@@ -168,16 +168,16 @@ Partial Class Form2
         cmbEvents.Size = New Size(300, 25)
         cmbEvents.TabIndex = 13
         ' 
-        ' Label1
+        ' lblEventSelection
         ' 
-        Label1.AutoSize = True
-        Label1.Font = New Font("Segoe UI", 12F, FontStyle.Bold)
-        Label1.ForeColor = Color.FromArgb(CByte(186), CByte(194), CByte(222))
-        Label1.Location = New Point(15, 10)
-        Label1.Name = "Label1"
-        Label1.Size = New Size(128, 21)
-        Label1.TabIndex = 0
-        Label1.Text = "Event Selection"
+        lblEventSelection.AutoSize = True
+        lblEventSelection.Font = New Font("Segoe UI", 12F, FontStyle.Bold)
+        lblEventSelection.ForeColor = Color.FromArgb(CByte(186), CByte(194), CByte(222))
+        lblEventSelection.Location = New Point(15, 10)
+        lblEventSelection.Name = "lblEventSelection"
+        lblEventSelection.Size = New Size(128, 21)
+        lblEventSelection.TabIndex = 0
+        lblEventSelection.Text = "Event Selection"
         ' 
         ' lblEffects
         ' 
@@ -216,17 +216,17 @@ Partial Class Form2
         lblversion.Text = "0.5"
         lblversion.TextAlign = ContentAlignment.MiddleCenter
         ' 
-        ' Label3
+        ' lblDisplayOptions
         ' 
-        Label3.AutoSize = True
-        Label3.BackColor = Color.Transparent
-        Label3.Font = New Font("Segoe UI", 12F, FontStyle.Bold)
-        Label3.ForeColor = Color.FromArgb(CByte(186), CByte(194), CByte(222))
-        Label3.Location = New Point(302, 63)
-        Label3.Name = "Label3"
-        Label3.Size = New Size(131, 21)
-        Label3.TabIndex = 0
-        Label3.Text = "Display Options"
+        lblDisplayOptions.AutoSize = True
+        lblDisplayOptions.BackColor = Color.Transparent
+        lblDisplayOptions.Font = New Font("Segoe UI", 12F, FontStyle.Bold)
+        lblDisplayOptions.ForeColor = Color.FromArgb(CByte(186), CByte(194), CByte(222))
+        lblDisplayOptions.Location = New Point(302, 63)
+        lblDisplayOptions.Name = "lblDisplayOptions"
+        lblDisplayOptions.Size = New Size(131, 21)
+        lblDisplayOptions.TabIndex = 0
+        lblDisplayOptions.Text = "Display Options"
         ' 
         ' set_autoStart
         ' 
@@ -264,26 +264,26 @@ Partial Class Form2
         txt_thumbWidth.Text = "300"
         txt_thumbWidth.TextAlign = HorizontalAlignment.Center
         ' 
-        ' Label5
+        ' lblThumbnailSettings
         ' 
-        Label5.AutoSize = True
-        Label5.Font = New Font("Segoe UI", 12F, FontStyle.Bold)
-        Label5.ForeColor = Color.FromArgb(CByte(186), CByte(194), CByte(222))
-        Label5.Location = New Point(111, 63)
-        Label5.Name = "Label5"
-        Label5.Size = New Size(159, 21)
-        Label5.TabIndex = 0
-        Label5.Text = "Thumbnail Settings"
+        lblThumbnailSettings.AutoSize = True
+        lblThumbnailSettings.Font = New Font("Segoe UI", 12F, FontStyle.Bold)
+        lblThumbnailSettings.ForeColor = Color.FromArgb(CByte(186), CByte(194), CByte(222))
+        lblThumbnailSettings.Location = New Point(111, 63)
+        lblThumbnailSettings.Name = "lblThumbnailSettings"
+        lblThumbnailSettings.Size = New Size(159, 21)
+        lblThumbnailSettings.TabIndex = 0
+        lblThumbnailSettings.Text = "Thumbnail Settings"
         ' 
-        ' Label6
+        ' lblThumbW
         ' 
-        Label6.AutoSize = True
-        Label6.ForeColor = Color.White
-        Label6.Location = New Point(114, 99)
-        Label6.Name = "Label6"
-        Label6.Size = New Size(21, 15)
-        Label6.TabIndex = 1
-        Label6.Text = "W:"
+        lblThumbW.AutoSize = True
+        lblThumbW.ForeColor = Color.White
+        lblThumbW.Location = New Point(114, 99)
+        lblThumbW.Name = "lblThumbW"
+        lblThumbW.Size = New Size(21, 15)
+        lblThumbW.TabIndex = 1
+        lblThumbW.Text = "W:"
         ' 
         ' txt_thumbHeight
         ' 
@@ -320,16 +320,16 @@ Partial Class Form2
         txt_btnHeight.TabIndex = 4
         txt_btnHeight.TextAlign = HorizontalAlignment.Center
         ' 
-        ' Label4
+        ' lblStartButton
         ' 
-        Label4.AutoSize = True
-        Label4.Font = New Font("Segoe UI", 12F, FontStyle.Bold)
-        Label4.ForeColor = Color.FromArgb(CByte(186), CByte(194), CByte(222))
-        Label4.Location = New Point(111, 61)
-        Label4.Name = "Label4"
-        Label4.Size = New Size(102, 21)
-        Label4.TabIndex = 0
-        Label4.Text = "Start Button"
+        lblStartButton.AutoSize = True
+        lblStartButton.Font = New Font("Segoe UI", 12F, FontStyle.Bold)
+        lblStartButton.ForeColor = Color.FromArgb(CByte(186), CByte(194), CByte(222))
+        lblStartButton.Location = New Point(111, 61)
+        lblStartButton.Name = "lblStartButton"
+        lblStartButton.Size = New Size(102, 21)
+        lblStartButton.TabIndex = 0
+        lblStartButton.Text = "Start Button"
         ' 
         ' Label7
         ' 
@@ -419,16 +419,16 @@ Partial Class Form2
         btnResetUsage.Text = "Reset"
         btnResetUsage.UseVisualStyleBackColor = False
         ' 
-        ' Label2
+        ' lblTokenLimits
         ' 
-        Label2.AutoSize = True
-        Label2.Font = New Font("Segoe UI", 12F, FontStyle.Bold)
-        Label2.ForeColor = Color.FromArgb(CByte(186), CByte(194), CByte(222))
-        Label2.Location = New Point(106, 60)
-        Label2.Name = "Label2"
-        Label2.Size = New Size(106, 21)
-        Label2.TabIndex = 0
-        Label2.Text = "Token Limits"
+        lblTokenLimits.AutoSize = True
+        lblTokenLimits.Font = New Font("Segoe UI", 12F, FontStyle.Bold)
+        lblTokenLimits.ForeColor = Color.FromArgb(CByte(186), CByte(194), CByte(222))
+        lblTokenLimits.Location = New Point(106, 60)
+        lblTokenLimits.Name = "lblTokenLimits"
+        lblTokenLimits.Size = New Size(106, 21)
+        lblTokenLimits.TabIndex = 0
+        lblTokenLimits.Text = "Token Limits"
         ' 
         ' txtCreditLimit
         ' 
@@ -585,7 +585,7 @@ Partial Class Form2
         ' 
         ' pnlEventSection
         ' 
-        pnlEventSection.Controls.Add(Label1)
+        pnlEventSection.Controls.Add(lblEventSelection)
         pnlEventSection.Controls.Add(cmbEvents)
         pnlEventSection.Controls.Add(lblEffects)
         pnlEventSection.Location = New Point(96, 50)
@@ -611,11 +611,11 @@ Partial Class Form2
         pnlPageDesign.Controls.Add(btnSelectSplash)
         pnlPageDesign.Controls.Add(bgPreviewBox)
         pnlPageDesign.Controls.Add(btnRemoveSplash)
-        pnlPageDesign.Controls.Add(Label5)
+        pnlPageDesign.Controls.Add(lblThumbnailSettings)
         pnlPageDesign.Controls.Add(btnSelectImage)
-        pnlPageDesign.Controls.Add(Label6)
+        pnlPageDesign.Controls.Add(lblThumbW)
         pnlPageDesign.Controls.Add(btnRemoveImage)
-        pnlPageDesign.Controls.Add(Label3)
+        pnlPageDesign.Controls.Add(lblDisplayOptions)
         pnlPageDesign.Controls.Add(txt_thumbWidth)
         pnlPageDesign.Controls.Add(set_noEffect)
         pnlPageDesign.Controls.Add(lblThumbH)
@@ -888,7 +888,7 @@ Partial Class Form2
         ' 
         ' pnlPageEvent
         ' 
-        pnlPageEvent.Controls.Add(Label13)
+        pnlPageEvent.Controls.Add(lblProcessingTimeout)
         pnlPageEvent.Controls.Add(lblSeconds)
         pnlPageEvent.Controls.Add(txtApiTimeout)
         pnlPageEvent.Controls.Add(lblTimeoutSetting)
@@ -936,7 +936,7 @@ Partial Class Form2
         ' 
         ' pnlPageLimits
         ' 
-        pnlPageLimits.Controls.Add(Label2)
+        pnlPageLimits.Controls.Add(lblTokenLimits)
         pnlPageLimits.Controls.Add(txtCreditLimit)
         pnlPageLimits.Controls.Add(btnResetUsage)
         pnlPageLimits.Controls.Add(lblCreditUsage)
@@ -950,12 +950,12 @@ Partial Class Form2
         ' 
         ' pnlPageButtons
         ' 
-        pnlPageButtons.Controls.Add(Label12)
-        pnlPageButtons.Controls.Add(Label11)
+        pnlPageButtons.Controls.Add(lblSizeH)
+        pnlPageButtons.Controls.Add(lblPosY)
         pnlPageButtons.Controls.Add(lblPos)
         pnlPageButtons.Controls.Add(lblSize)
         pnlPageButtons.Controls.Add(lblScreenRef)
-        pnlPageButtons.Controls.Add(Label4)
+        pnlPageButtons.Controls.Add(lblStartButton)
         pnlPageButtons.Controls.Add(txtStartText)
         pnlPageButtons.Controls.Add(txt_btnX)
         pnlPageButtons.Controls.Add(lblStartText)
@@ -965,7 +965,7 @@ Partial Class Form2
         pnlPageButtons.Controls.Add(btnSelectTextColor)
         pnlPageButtons.Controls.Add(txt_btnWidth)
         pnlPageButtons.Controls.Add(picCloseBtnPreview)
-        pnlPageButtons.Controls.Add(Label10)
+        pnlPageButtons.Controls.Add(lblCloseButton)
         pnlPageButtons.Controls.Add(btnSelectCloseBtnImage)
         pnlPageButtons.Controls.Add(set_CloseButton)
         pnlPageButtons.Controls.Add(lblCloseBtnTransparency)
@@ -979,25 +979,25 @@ Partial Class Form2
         pnlPageButtons.TabIndex = 2
         pnlPageButtons.Visible = False
         ' 
-        ' Label12
+        ' lblSizeH
         ' 
-        Label12.AutoSize = True
-        Label12.ForeColor = Color.White
-        Label12.Location = New Point(241, 156)
-        Label12.Name = "Label12"
-        Label12.Size = New Size(14, 15)
-        Label12.TabIndex = 23
-        Label12.Text = "h"
+        lblSizeH.AutoSize = True
+        lblSizeH.ForeColor = Color.White
+        lblSizeH.Location = New Point(241, 156)
+        lblSizeH.Name = "lblSizeH"
+        lblSizeH.Size = New Size(14, 15)
+        lblSizeH.TabIndex = 23
+        lblSizeH.Text = "h"
         ' 
-        ' Label11
+        ' lblPosY
         ' 
-        Label11.AutoSize = True
-        Label11.ForeColor = Color.White
-        Label11.Location = New Point(242, 124)
-        Label11.Name = "Label11"
-        Label11.Size = New Size(13, 15)
-        Label11.TabIndex = 22
-        Label11.Text = "y"
+        lblPosY.AutoSize = True
+        lblPosY.ForeColor = Color.White
+        lblPosY.Location = New Point(242, 124)
+        lblPosY.Name = "lblPosY"
+        lblPosY.Size = New Size(13, 15)
+        lblPosY.TabIndex = 22
+        lblPosY.Text = "y"
         ' 
         ' picCloseBtnPreview
         ' 
@@ -1011,16 +1011,16 @@ Partial Class Form2
         picCloseBtnPreview.TabIndex = 20
         picCloseBtnPreview.TabStop = False
         ' 
-        ' Label10
+        ' lblCloseButton
         ' 
-        Label10.AutoSize = True
-        Label10.Font = New Font("Segoe UI", 12F, FontStyle.Bold)
-        Label10.ForeColor = Color.FromArgb(CByte(186), CByte(194), CByte(222))
-        Label10.Location = New Point(111, 189)
-        Label10.Name = "Label10"
-        Label10.Size = New Size(107, 21)
-        Label10.TabIndex = 18
-        Label10.Text = "Close Button"
+        lblCloseButton.AutoSize = True
+        lblCloseButton.Font = New Font("Segoe UI", 12F, FontStyle.Bold)
+        lblCloseButton.ForeColor = Color.FromArgb(CByte(186), CByte(194), CByte(222))
+        lblCloseButton.Location = New Point(111, 189)
+        lblCloseButton.Name = "lblCloseButton"
+        lblCloseButton.Size = New Size(107, 21)
+        lblCloseButton.TabIndex = 18
+        lblCloseButton.Text = "Close Button"
         ' 
         ' btnSelectCloseBtnImage
         ' 
@@ -1090,16 +1090,16 @@ Partial Class Form2
         txtClosePasscode.TabIndex = 25
         txtClosePasscode.TextAlign = HorizontalAlignment.Center
         ' 
-        ' Label13
+        ' lblProcessingTimeout
         ' 
-        Label13.AutoSize = True
-        Label13.Font = New Font("Segoe UI", 12F, FontStyle.Bold)
-        Label13.ForeColor = Color.FromArgb(CByte(186), CByte(194), CByte(222))
-        Label13.Location = New Point(111, 194)
-        Label13.Name = "Label13"
-        Label13.Size = New Size(160, 21)
-        Label13.TabIndex = 25
-        Label13.Text = "Processing Timeout"
+        lblProcessingTimeout.AutoSize = True
+        lblProcessingTimeout.Font = New Font("Segoe UI", 12F, FontStyle.Bold)
+        lblProcessingTimeout.ForeColor = Color.FromArgb(CByte(186), CByte(194), CByte(222))
+        lblProcessingTimeout.Location = New Point(111, 194)
+        lblProcessingTimeout.Name = "lblProcessingTimeout"
+        lblProcessingTimeout.Size = New Size(160, 21)
+        lblProcessingTimeout.TabIndex = 25
+        lblProcessingTimeout.Text = "Processing Timeout"
         ' 
         ' Form2
         ' 

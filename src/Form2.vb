@@ -55,11 +55,11 @@ Partial Public Class Form2
     Friend WithEvents nudCloseBtnTransparency As NumericUpDown
     Friend WithEvents lblClosePasscode As Label
     Friend WithEvents txtClosePasscode As TextBox
-    Friend WithEvents Label10 As Label
+    Friend WithEvents lblCloseButton As Label
     Friend WithEvents picCloseBtnPreview As PictureBox
-    Friend WithEvents Label12 As Label
-    Friend WithEvents Label11 As Label
-    Friend WithEvents Label13 As Label
+    Friend WithEvents lblSizeH As Label
+    Friend WithEvents lblPosY As Label
+    Friend WithEvents lblProcessingTimeout As Label
 
     ''' <summary>
     ''' Unlike the designer controls, these are declared without WithEvents, so a Handles clause on
