@@ -9,7 +9,7 @@ Public Class ConfigurationManager
     Shared Sub New()
         ' Initialize debounced save timer
         _saveTimer = New System.Windows.Forms.Timer()
-        _saveTimer.Interval = 1000 ' 1 second debounce
+        _saveTimer.Interval = Constants.AUTO_SAVE_DELAY_MS ' 1 second debounce
         AddHandler _saveTimer.Tick, AddressOf SaveSettings
         _saveTimer.Enabled = False
     End Sub

@@ -1186,7 +1186,7 @@ Public Class Form3
             ' per process. Taking the value modulo 2147483647 keeps it inside Integer, and hash*31
             ' stays well inside Long. For example, "ab" gives 17*31+97 = 624, then 624*31+98 =
             ' 19442.
-            hash = (hash * 31 + AscW(ch)) Mod 2147483647
+            hash = (hash * 31 + AscW(ch)) Mod Integer.MaxValue
         Next
         Return CInt(hash)
     End Function

@@ -13,7 +13,7 @@ Public Class Form4
     Public Sub New()
         InitializeComponent()
         _httpClient = New HttpClient() With {
-            .Timeout = TimeSpan.FromSeconds(30)
+            .Timeout = TimeSpan.FromSeconds(Constants.API_TIMEOUT_SECONDS)
         }
         ' Configure picture box from loadingImagePath if available
         If Not String.IsNullOrEmpty(My.Settings.loadingImagePath) AndAlso File.Exists(My.Settings.loadingImagePath) Then
@@ -281,8 +281,7 @@ Public Class Form4
             End If
 
             Dim imageFile As New FileInfo(imagePath)
-            ' 10485760 is 10 × 1024 × 1024 bytes.
-            If imageFile.Length > 10485760 Then ' 10MB max file size
+            If imageFile.Length > Constants.MAX_FILE_SIZE_MB * 1024 * 1024 Then ' 10MB max file size
                 UIHelper.ShowError("The file size exceeds the maximum allowed limit.", "File Too Large")
                 Return
             End If

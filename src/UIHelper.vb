@@ -34,7 +34,7 @@ Public Class UIHelper
         If String.IsNullOrWhiteSpace(apiKey) Then Return False
         
         ' Basic validation: must be at least 10 characters
-        Return apiKey.Length >= 10
+        Return apiKey.Length >= Constants.MIN_API_KEY_LENGTH
     End Function
     
     ''' <summary>
@@ -51,11 +51,11 @@ Public Class UIHelper
             Return (False, "Password cannot be empty.")
         End If
         
-        If username.Length < 3 Then
+        If username.Length < Constants.MIN_USERNAME_LENGTH Then
             Return (False, "Username must be at least 3 characters long.")
         End If
         
-        If password.Length < 6 Then
+        If password.Length < Constants.MIN_PASSWORD_LENGTH Then
             Return (False, "Password must be at least 6 characters long.")
         End If
         
