@@ -355,7 +355,6 @@ Partial Public Class Form2
 
             If idProperty IsNot Nothing AndAlso nameProperty IsNot Nothing Then
                 Dim eventId = CInt(idProperty.GetValue(selectedItem))
-                Dim eventName = nameProperty.GetValue(selectedItem).ToString()
 
                 ' Save the event id to settings
                 My.Settings.EventID = eventId

@@ -1097,8 +1097,7 @@ Public Class Form3
                 Return
             End If
 
-            Dim images As List(Of Dictionary(Of String, Object)) = Await ApiService.GetImagesAsync(My.Settings.EventID, My.Settings.CurrentUsername, My.Settings.UserID.ToString())
-            imageRows = images
+            imageRows = Await ApiService.GetImagesAsync(My.Settings.EventID, My.Settings.CurrentUsername, My.Settings.UserID.ToString())
             LoadImagesIntoPanel()
         Catch ex As Exception
             MessageBox.Show("Error loading images: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -61,8 +61,7 @@ Public Class ImageCache
             ' No separator is added, so a base address must end with "/", as the fixed ones below
             ' do.
             Dim fullImageUrl As String = Await GetImageBaseUrlAsync(imageType) & imageUrl
-            Dim downloadedImage As Image = Await DownloadAndCacheImageAsyncReturnImage(pictureBox, fullImageUrl, cacheFilePath)
-            Return downloadedImage
+            Return Await DownloadAndCacheImageAsyncReturnImage(pictureBox, fullImageUrl, cacheFilePath)
         Catch
             ' Every failure, including network and decode errors, yields Nothing rather than an
             ' exception.
