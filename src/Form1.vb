@@ -22,8 +22,8 @@ Public Class Form1
 
         ' Load saved credentials
         Try
-            Dim saveUsername As Boolean = ConfigurationManager.GetValue(Of Boolean)("rememberme", False)
-            If saveUsername Then
+            Dim rememberMe As Boolean = ConfigurationManager.GetValue(Of Boolean)("rememberme", False)
+            If rememberMe Then
                 Dim savedUser As String = ConfigurationManager.GetValue(Of String)("username", "")
                 Dim savedPass As String = UnprotectPassword(ConfigurationManager.GetValue(Of String)("password", ""))
 

@@ -363,10 +363,10 @@ Partial Public Class Form2
                     If eventInfo.ContainsKey("id") AndAlso eventInfo.ContainsKey("name") AndAlso eventInfo.ContainsKey("count") Then
                         Dim eventId = Convert.ToInt32(eventInfo("id"))
                         Dim eventName = eventInfo("name").ToString()
-                        Dim eventCounts = eventInfo("count").ToString()
+                        Dim effectCount = eventInfo("count").ToString()
 
                         ' Create a simple object to hold event data
-                        Dim eventItem = New With {.Id = eventId, .Name = eventName, .EffectCount = eventCounts}
+                        Dim eventItem = New With {.Id = eventId, .Name = eventName, .EffectCount = effectCount}
                         cmbEvents.Items.Add(eventItem)
                     End If
                 Next

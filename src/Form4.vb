@@ -271,7 +271,7 @@ Public Class Form4
     ''' </summary>
     Private Async Function ProcessCaptureAsync(imagePath As String) As Task
         Dim processedImageData As Byte() = Nothing
-        Dim tempFilePath As String = Nothing
+        Dim backupFilePath As String = Nothing
 
         Try
             Dim serviceName As String = If(My.Settings.current_type, String.Empty)
@@ -338,10 +338,10 @@ Public Class Form4
 
             ' A Nothing or empty response leaves the file untouched and writes no backup.
             If processedImageData IsNot Nothing AndAlso processedImageData.Length > 0 Then
-                tempFilePath = $"{imagePath}.backup"
+                backupFilePath = $"{imagePath}.backup"
                 ' The backup sits next to the image, and overwrite is allowed so a leftover backup
                 ' from an earlier run cannot block processing.
-                File.Copy(imagePath, tempFilePath, True)
+                File.Copy(imagePath, backupFilePath, True)
 
                 Try
                     File.WriteAllBytes(imagePath, processedImageData)
@@ -353,16 +353,16 @@ Public Class Form4
                         ConfigurationManager.SaveNow()
                     End If
 
-                    If File.Exists(tempFilePath) Then
-                        File.Delete(tempFilePath)
+                    If File.Exists(backupFilePath) Then
+                        File.Delete(backupFilePath)
                     End If
                 Catch ex As Exception
                     ' On failure the backup is copied back over the partly written file and
                     ' removed, so the capture stays as it was. The rethrow is reported by the
                     ' outer Catch.
-                    If File.Exists(tempFilePath) Then
-                        File.Copy(tempFilePath, imagePath, True)
-                        File.Delete(tempFilePath)
+                    If File.Exists(backupFilePath) Then
+                        File.Copy(backupFilePath, imagePath, True)
+                        File.Delete(backupFilePath)
                     End If
                     Throw New Exception($"Failed to save processed image: {ex.Message}", ex)
                 End Try
